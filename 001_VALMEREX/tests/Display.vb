@@ -1,0 +1,52 @@
+Imports System.Threading
+
+''' <summary>
+''' The display stand-in (stubs/vfd.py) on a pseudo-terminal linked at port, and what it prints.
+''' </summary>
+Public Class Display
+    Implements IDisposable
+
+    Private ReadOnly shown As New List(Of String)
+    Private ReadOnly stand_in As Process
+    Private ReadOnly port As String
+
+    Public Sub New(Optional ByVal port As String = "/dev/ttyUSB0")
+        Me.port = port
+        Dim start As New ProcessStartInfo("python3", """" & IO.Path.Combine(Top, "stubs", "vfd.py") & """ " & port)
+        start.UseShellExecute = False
+        start.RedirectStandardOutput = True
+        stand_in = Process.Start(start)
+        AddHandler stand_in.OutputDataReceived, Sub(sender, e)
+                                                    SyncLock shown
+                                                        shown.Add(e.Data)
+                                                    End SyncLock
+                                                End Sub
+        stand_in.BeginOutputReadLine()
+        Shows("ready")
+    End Sub
+
+    ''' <summary>Waits until the display has printed the line what, and gives what it has printed.</summary>
+    Public Function Shows(ByVal what As String, Optional ByVal seconds As Integer = 20) As String()
+        Dim until = Date.Now.AddSeconds(seconds)
+        Do
+            SyncLock shown
+                If shown.Any(Function(l) l IsNot Nothing AndAlso l.StartsWith(what)) OrElse Date.Now > until Then Return shown.ToArray()
+            End SyncLock
+            Thread.Sleep(100)
+        Loop
+    End Function
+
+    ''' <summary>Forgets what the display has printed so far.</summary>
+    Public Sub Forget()
+        SyncLock shown
+            shown.Clear()
+        End SyncLock
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        stand_in.Kill()
+        stand_in.WaitForExit()
+        IO.File.Delete(port)
+    End Sub
+
+End Class

@@ -1,0 +1,124 @@
+' Stand-in for System.IO.Ports.SerialPort, compiled into 001 off Windows only (see README): Mono's own
+' class never raises DataReceived, throws on ReceivedBytesThreshold and cannot open a pseudo-terminal.
+' It holds only the members 001 calls, and moves the real bytes to and from the port's device file.
+Namespace Global.System.IO.Ports
+
+    Public Class SerialPort
+        Inherits System.ComponentModel.Component
+
+        Public Property PortName As String
+        Public Property BaudRate As Integer = 9600
+        Public Property Parity As Parity
+        Public Property DataBits As Integer = 8
+        Public Property StopBits As StopBits = StopBits.One
+        Public Property Encoding As System.Text.Encoding = System.Text.Encoding.ASCII
+        Public Property ReceivedBytesThreshold As Integer = 1
+
+        Public Event DataReceived(ByVal sender As Object, ByVal e As SerialDataReceivedEventArgs)
+
+        Private port As System.IO.FileStream
+        Private ReadOnly received As New List(Of Byte)
+
+        Public Sub New(ByVal container As System.ComponentModel.IContainer)
+            container.Add(Me)
+        End Sub
+
+        ''' <summary>
+        ''' The USB and ACM serial devices only: /dev/ttyS* is this machine's console.
+        ''' </summary>
+        Public Shared Function GetPortNames() As String()
+            Dim names As New List(Of String)
+            names.AddRange(System.IO.Directory.GetFiles("/dev", "ttyUSB*"))
+            names.AddRange(System.IO.Directory.GetFiles("/dev", "ttyACM*"))
+            names.Sort()
+            Return names.ToArray()
+        End Function
+
+        Public ReadOnly Property IsOpen As Boolean
+            Get
+                Return port IsNot Nothing
+            End Get
+        End Property
+
+        Public Sub Open()
+            port = New System.IO.FileStream(PortName, System.IO.FileMode.Open, System.IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite, 1)
+            SyncLock received
+                received.Clear()
+            End SyncLock
+            Dim reader As New System.Threading.Thread(AddressOf Receive)
+            reader.IsBackground = True
+            reader.Start(port)
+        End Sub
+
+        ''' <summary>
+        ''' Does not wait for the reader thread: it may be held in the form's Invoke while a message box is up.
+        ''' </summary>
+        Public Sub Close()
+            If port IsNot Nothing Then
+                port.Close()
+                port = Nothing
+            End If
+        End Sub
+
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            Close()
+            MyBase.Dispose(disposing)
+        End Sub
+
+        Public Sub Write(ByVal buffer As Byte(), ByVal offset As Integer, ByVal count As Integer)
+            port.Write(buffer, offset, count)
+            port.Flush()
+        End Sub
+
+        Public Sub Write(ByVal text As String)
+            Dim bytes As Byte() = Encoding.GetBytes(text)
+            Write(bytes, 0, bytes.Length)
+        End Sub
+
+        Public Function ReadExisting() As String
+            SyncLock received
+                Dim text As String = Encoding.GetString(received.ToArray())
+                received.Clear()
+                Return text
+            End SyncLock
+        End Function
+
+        ''' <summary>
+        ''' Reads the device until the port is closed; a read returns 0 bytes after 0.1 s without data.
+        ''' </summary>
+        Private Sub Receive(ByVal state As Object)
+            Dim device As System.IO.FileStream = CType(state, System.IO.FileStream)
+            Dim chunk(255) As Byte
+            Dim count As Integer
+            Try
+                Do While device Is port
+                    count = device.Read(chunk, 0, chunk.Length)
+                    If count > 0 Then
+                        SyncLock received
+                            received.AddRange(chunk.Take(count))
+                            count = received.Count
+                        End SyncLock
+                        If count >= ReceivedBytesThreshold Then
+                            RaiseEvent DataReceived(Me, New SerialDataReceivedEventArgs(SerialData.Chars))
+                        End If
+                    End If
+                Loop
+            Catch ex As Exception When TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is ObjectDisposedException
+                ' Closed while reading.
+            End Try
+        End Sub
+
+    End Class
+
+    Public Class SerialDataReceivedEventArgs
+        Inherits EventArgs
+
+        Public ReadOnly Property EventType As SerialData
+
+        Friend Sub New(ByVal eventType As SerialData)
+            Me.EventType = eventType
+        End Sub
+
+    End Class
+
+End Namespace
