@@ -18,6 +18,7 @@ Namespace Global.System.IO.Ports
 
         Private port As System.IO.FileStream
         Private ReadOnly received As New List(Of Byte)
+        Private ReadOnly reading As New Object
 
         Public Sub New(ByVal container As System.ComponentModel.IContainer)
             container.Add(Me)
@@ -51,13 +52,15 @@ Namespace Global.System.IO.Ports
         End Sub
 
         ''' <summary>
-        ''' Does not wait for the reader thread: it may be held in the form's Invoke while a message box is up.
+        ''' Waits for a read under way (at most 0.1 s), so that no reader of this port takes bytes that come
+        ''' after, but not for the reader thread: it may be held in the form's Invoke while a message box is up.
         ''' </summary>
         Public Sub Close()
-            If port IsNot Nothing Then
-                port.Close()
+            Dim device As System.IO.FileStream = port
+            SyncLock reading
                 port = Nothing
-            End If
+            End SyncLock
+            If device IsNot Nothing Then device.Close()
         End Sub
 
         Protected Overrides Sub Dispose(ByVal disposing As Boolean)
@@ -90,22 +93,21 @@ Namespace Global.System.IO.Ports
             Dim device As System.IO.FileStream = CType(state, System.IO.FileStream)
             Dim chunk(255) As Byte
             Dim count As Integer
-            Try
-                Do While device Is port
+            Do
+                SyncLock reading
+                    If device IsNot port Then Exit Do
                     count = device.Read(chunk, 0, chunk.Length)
                     If count > 0 Then
                         SyncLock received
                             received.AddRange(chunk.Take(count))
                             count = received.Count
                         End SyncLock
-                        If count >= ReceivedBytesThreshold Then
-                            RaiseEvent DataReceived(Me, New SerialDataReceivedEventArgs(SerialData.Chars))
-                        End If
                     End If
-                Loop
-            Catch ex As Exception When TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is ObjectDisposedException
-                ' Closed while reading.
-            End Try
+                End SyncLock
+                If count > 0 AndAlso count >= ReceivedBytesThreshold Then
+                    RaiseEvent DataReceived(Me, New SerialDataReceivedEventArgs(SerialData.Chars))
+                End If
+            Loop
         End Sub
 
     End Class

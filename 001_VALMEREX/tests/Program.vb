@@ -25,6 +25,21 @@ Module Program
     End Property
 
     ''' <summary>
+    ''' A run folder of the test's own: what run/ holds (see run.sh) but the files whose names end with one
+    ''' of leftOut, and a firmware file fw.bin and an empty one, empty.bin.
+    ''' </summary>
+    Public Function RunFolder(ByVal ParamArray leftOut As String()) As String
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        Process.Start("cp", "-a """ & IO.Path.Combine(Top, "run") & """ " & folder).WaitForExit()
+        For Each file In IO.Directory.GetFiles(folder).Where(Function(f) leftOut.Any(Function(name) f.EndsWith(name)))
+            IO.File.Delete(file)
+        Next
+        IO.File.WriteAllBytes(IO.Path.Combine(folder, "fw.bin"), Enumerable.Range(0, 4096).Select(Function(i) CByte(i Mod 251)).ToArray())
+        IO.File.WriteAllBytes(IO.Path.Combine(folder, "empty.bin"), {})
+        Return folder
+    End Function
+
+    ''' <summary>
     ''' Runs a program from folder as a child process (see Main) and gives what it wrote once it has ended,
     ''' or after a minute, when it is killed.
     ''' </summary>
