@@ -10,11 +10,15 @@ mkdir -p "$run"
 gcc -shared -fPIC -o "$run/${dir}lmdfu.dll" "$top/stubs/lmdfu.c"
 cp "$top/stubs/lmusbdll.dll" "$run/${dir}lmusbdll.dll"
 cp "$top/stubs/cmd" "$run/cmd"
+# Mono's process start turns the backslashes of 001's Shell line into slashes: the programmers are
+# started as C:/VALMEREX_PL-200_VFD/..., which leads back to the same files.
+mkdir -p "$run/C:/VALMEREX_PL-200_VFD"
 for program in "002_VALMEREX/src/bin/Debug/net48/PL-200 VFD USB DFU Programmer.exe" \
 	"003_VALMEREX/src/bin/Debug/net48/PL-200 VFD UART DFU Programmer.exe"; do
 	starter="$run/$dir$(basename "$program")"
 	printf '#!/bin/sh\nexec mono "%s"\n' "$top/$program" > "$starter"
 	chmod +x "$starter"
+	ln -sfn "../../$dir$(basename "$program")" "$run/C:/VALMEREX_PL-200_VFD/$(basename "$program")"
 done
 [ -n "$1" ] || exit 0
 if [ -z "$DISPLAY" ]; then

@@ -19,6 +19,7 @@ Namespace Global.System.IO.Ports
         Private port As System.IO.FileStream
         Private ReadOnly received As New List(Of Byte)
         Private ReadOnly reading As New Object
+        Private context As System.Threading.SynchronizationContext
 
         Public Sub New(ByVal container As System.ComponentModel.IContainer)
             container.Add(Me)
@@ -46,6 +47,7 @@ Namespace Global.System.IO.Ports
             SyncLock received
                 received.Clear()
             End SyncLock
+            context = System.Threading.SynchronizationContext.Current
             Dim reader As New System.Threading.Thread(AddressOf Receive)
             reader.IsBackground = True
             reader.Start(port)
@@ -64,7 +66,7 @@ Namespace Global.System.IO.Ports
         End Sub
 
         Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-            Close()
+            If disposing Then Close()
             MyBase.Dispose(disposing)
         End Sub
 
@@ -88,6 +90,9 @@ Namespace Global.System.IO.Ports
 
         ''' <summary>
         ''' Reads the device until the port is closed; a read returns 0 bytes after 0.1 s without data.
+        ''' DataReceived is raised on the thread that opened the port, as a form's handler that Invokes
+        ''' itself runs: Mono's InvokeRequired is False for a control that has no handle yet (001's hidden
+        ''' txtReceive), so the handler would run on this thread. The reader waits for it, as in Invoke.
         ''' </summary>
         Private Sub Receive(ByVal state As Object)
             Dim device As System.IO.FileStream = CType(state, System.IO.FileStream)
@@ -105,7 +110,11 @@ Namespace Global.System.IO.Ports
                     End If
                 End SyncLock
                 If count > 0 AndAlso count >= ReceivedBytesThreshold Then
-                    RaiseEvent DataReceived(Me, New SerialDataReceivedEventArgs(SerialData.Chars))
+                    If context Is Nothing Then
+                        RaiseEvent DataReceived(Me, New SerialDataReceivedEventArgs(SerialData.Chars))
+                    Else
+                        context.Send(Sub(e) RaiseEvent DataReceived(Me, CType(e, SerialDataReceivedEventArgs)), New SerialDataReceivedEventArgs(SerialData.Chars))
+                    End If
                 End If
             Loop
         End Sub

@@ -25,23 +25,16 @@ Public Class Display
         Shows("ready")
     End Sub
 
-    ''' <summary>Waits until the display has printed the line what, and gives what it has printed.</summary>
-    Public Function Shows(ByVal what As String, Optional ByVal seconds As Integer = 20) As String()
-        Dim until = Date.Now.AddSeconds(seconds)
+    ''' <summary>Waits until the display has printed a line starting with what, and gives what it has printed.</summary>
+    Public Function Shows(ByVal what As String) As String()
+        Dim until = Date.Now.AddSeconds(20)
         Do
             SyncLock shown
-                If shown.Any(Function(l) l IsNot Nothing AndAlso l.StartsWith(what)) OrElse Date.Now > until Then Return shown.ToArray()
+                If shown.Any(Function(l) l IsNot Nothing AndAlso l.StartsWith(what)) OrElse Date.Now > until Then Return shown.Where(Function(l) l IsNot Nothing).ToArray()
             End SyncLock
             Thread.Sleep(100)
         Loop
     End Function
-
-    ''' <summary>Forgets what the display has printed so far.</summary>
-    Public Sub Forget()
-        SyncLock shown
-            shown.Clear()
-        End SyncLock
-    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         stand_in.Kill()

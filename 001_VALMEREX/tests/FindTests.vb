@@ -1,23 +1,29 @@
 Imports Xunit
 
-''' <summary>Jobs 1 and 2: start, and finding the display.</summary>
+''' <summary>Jobs 1, 2 and 13: start, finding the display, and Close.</summary>
 Public Class FindTests
+
+    Private Shared ReadOnly Controls As String() = {"btnSend", "ComboBox1", "ComboBox2", "ComboBox3", "Button1", "Button2", "Button3", "Button4", "Button5", "Button6", "Button7", "Button8"}
 
     <Fact>
     Public Sub StartFindsTheDisplayAndEnablesTheForm()
-        Using setup As New VfdSetup()
-            Assert.Equal("Found PL-200 VFD: /dev/ttyUSB0 Baud Rate 9600", setup.Dialogs.Messages(0))
-            Assert.Contains("line1: [  PL-200 VFD Setup  ]", setup.Display.Shows("line1: [  PL-200 VFD Setup"))
-            For Each name In {"btnSend", "ComboBox1", "ComboBox2", "ComboBox3", "Button1", "Button2", "Button3", "Button4", "Button5", "Button6", "Button7", "Button8"}
-                Assert.True(setup.Find(name).Enabled, name)
-            Next
+        Using display As New Display()
+            Dim output = RunChild(RunFolder(), SetupProgram, {"ok"}.Concat(Controls.Select(Function(c) "enabled:" & c)).Concat({"close"}).ToArray())
+            Assert.Equal({Found}.Concat(Controls.Select(Function(c) c & " enabled: True")), output)
+            Assert.Equal(DisplayFound, display.Shows("line2"))
         End Using
     End Sub
 
     <Fact>
     Public Sub StartWithNoPortSaysSoAndEnds()
-        Dim output = RunChild(Top, GetType(VALMEREX.Form1).Assembly.Location)
-        Assert.Equal("message: No Any ComPort Device Exist!!" & vbLf, output.Replace(vbCrLf, vbLf))
+        Assert.Equal({"message: No Any ComPort Device Exist!!"}, RunChild(RunFolder(), SetupProgram))
+    End Sub
+
+    <Fact>
+    Public Sub CloseEndsTheProgram()
+        Using display As New Display()
+            Assert.Equal({Found}, RunChild(RunFolder(), SetupProgram, "ok", "click:btnEnd"))
+        End Using
     End Sub
 
 End Class

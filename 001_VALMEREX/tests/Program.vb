@@ -8,7 +8,7 @@ Module Program
 
     <STAThread>
     Sub Main(ByVal args As String())
-        Dim dialogs As New Dialogs(args.Skip(1).ToArray())
+        Dim dialogs As New Dialogs(args.Skip(1))
         Dim start = Assembly.LoadFrom(args(0)).EntryPoint
         start.Invoke(Nothing, If(start.GetParameters().Length = 0, Nothing, New Object() {New String() {}}))
     End Sub
@@ -40,33 +40,38 @@ Module Program
     End Function
 
     ''' <summary>
-    ''' Runs a program from folder as a child process (see Main) and gives what it wrote once it has ended,
-    ''' or after a minute, when it is killed.
+    ''' Runs a program from folder as a child process (see Main) and gives the lines it wrote once it has
+    ''' ended, or after a minute, when it is killed.
     ''' </summary>
-    Public Function RunChild(ByVal folder As String, ByVal program As String, ByVal ParamArray steps As String()) As String
+    Public Function RunChild(ByVal folder As String, ByVal program As String, ByVal ParamArray steps As String()) As String()
         Dim start As New ProcessStartInfo("mono", String.Join(" ", {GetType(Program).Assembly.Location, program}.Concat(steps).Select(Function(a) """" & a & """")))
         start.WorkingDirectory = folder
         start.UseShellExecute = False
         start.RedirectStandardOutput = True
         start.EnvironmentVariables("LD_LIBRARY_PATH") = folder
-        Dim output As New Text.StringBuilder
-        Using child = Process.Start(start)
-            AddHandler child.OutputDataReceived, Sub(sender, e)
-                                                     If e.Data Is Nothing Then Return
-                                                     SyncLock output
-                                                         output.AppendLine(e.Data)
-                                                     End SyncLock
-                                                 End Sub
-            child.BeginOutputReadLine()
-            If Not child.WaitForExit(60000) Then
-                child.Kill()
-                output.AppendLine("(killed)")
-            End If
-            Threading.Thread.Sleep(300)
-            SyncLock output
-                Return output.ToString()
-            End SyncLock
-        End Using
+        Dim output As New List(Of String)
+        Dim child = Process.Start(start)
+        Dim reader As New Threading.Thread(Sub()
+                                               Dim line = child.StandardOutput.ReadLine()
+                                               Do Until line Is Nothing
+                                                   SyncLock output
+                                                       output.Add(line)
+                                                   End SyncLock
+                                                   line = child.StandardOutput.ReadLine()
+                                               Loop
+                                           End Sub)
+        reader.IsBackground = True
+        reader.Start()
+        If Not child.WaitForExit(60000) Then
+            child.Kill()
+            reader.Join(1000)
+            Return output.Concat({"(killed)"}).ToArray()
+        End If
+        ' A programmer that the child started holds the output open: what the child wrote is read by then.
+        reader.Join(1000)
+        SyncLock output
+            Return output.ToArray()
+        End SyncLock
     End Function
 
 End Module

@@ -43,21 +43,20 @@ namespace VALMEREX.Tests
 				Form dialog = forms.FirstOrDefault(f => f.Modal && f.Visible);
 				if (dialog == null)
 				{
-					if (forms.Length == 0)
-						continue;
-					Form main = forms[0];
-					if (step.StartsWith("click:") && main.Controls.Find(step.Substring(6), true)[0].Enabled)
+					Form main = forms.FirstOrDefault(f => !f.Modal);
+					Control[] found = main == null || !step.Contains(":") ? new Control[0] : main.Controls.Find(step.Substring(step.IndexOf(':') + 1), true);
+					if (step.StartsWith("click:") && found.Length > 0 && found[0].Enabled)
 					{
 						this.steps.Dequeue();
-						Button button = (Button)main.Controls.Find(step.Substring(6), true)[0];
+						Button button = (Button)found[0];
 						button.BeginInvoke(new Action(button.PerformClick));
 					}
-					else if (step.StartsWith("text:"))
+					else if (step.StartsWith("text:") && found.Length > 0)
 					{
 						this.steps.Dequeue();
-						Console.WriteLine(step.Substring(5) + ": " + main.Controls.Find(step.Substring(5), true)[0].Text);
+						Console.WriteLine(step.Substring(5) + ": " + found[0].Invoke(new Func<string>(() => found[0].Text)));
 					}
-					else if (step == "close")
+					else if (step == "close" && main != null)
 					{
 						this.steps.Dequeue();
 						main.BeginInvoke(new Action(main.Close));

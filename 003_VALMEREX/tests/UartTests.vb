@@ -5,20 +5,16 @@ Public Class UartTests
 
     Private Shared ReadOnly Programmer As String = GetType(VALMEREX.Form1).Assembly.Location
 
-    Private Shared Function Lines(ByVal output As String) As String()
-        Return output.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.TrimEnd(vbCr(0))).ToArray()
-    End Function
-
     <Fact>
     Public Sub StartAsksForTheFileAndListsThePorts()
-        Dim output = Lines(RunChild(RunFolder(), Programmer, "file:fw.bin", "text:Label2", "text:cmbCOM", "close"))
+        Dim output = RunChild(RunFolder(), Programmer, "file:fw.bin", "text:Label2", "text:cmbCOM", "close")
         Dim first = IO.Ports.SerialPort.GetPortNames().OrderBy(Function(p) p).First()
         Assert.Equal({"Label2: C:\VALMEREX_PL-200_VFD\fw.bin", "cmbCOM: " & first}, output)
     End Sub
 
     <Fact>
     Public Sub UpgradeRunsEveryStageAndSaysOK()
-        Dim output = Lines(RunChild(RunFolder(), Programmer, "file:fw.bin", "text:cmbCOM", "click:Button1", "ok", "ok", "ok", "ok"))
+        Dim output = RunChild(RunFolder(), Programmer, "file:fw.bin", "text:cmbCOM", "click:Button1", "ok", "ok", "ok", "ok")
         Dim port = output(0).Substring("cmbCOM: ".Length)
         Dim expected As New List(Of String) From {
             "message: Use fw.bin  File To Upgrade VFD Firmware?",
@@ -33,7 +29,7 @@ Public Class UartTests
 
     <Fact>
     Public Sub AFileTheLibraryCannotUseFailsAtTheFirstStage()
-        Dim output = Lines(RunChild(RunFolder(), Programmer, "file:empty.bin", "click:Button1", "ok", "ok", "ok", "ok"))
+        Dim output = RunChild(RunFolder(), Programmer, "file:empty.bin", "click:Button1", "ok", "ok", "ok", "ok")
         Assert.Equal("message: Firmware Upgrade Fail!! Please Restart VFD And Upgrade Again!!", output.Last())
         Assert.Single(output, Function(l) l.StartsWith("lmdfu: UART stage 0 empty.bin") AndAlso l.EndsWith(": fail"))
         Assert.DoesNotContain(output, Function(l) l.StartsWith("lmdfu: UART stage 1"))
@@ -43,26 +39,26 @@ Public Class UartTests
     <InlineData("lmdfu.dll")>
     <InlineData("lmusbdll.dll")>
     Public Sub AMissingLibrarySaysWhichAndEnds(ByVal library As String)
-        Dim output = Lines(RunChild(RunFolder(library), Programmer, "file:fw.bin", "click:Button1", "ok", "ok", "ok"))
+        Dim output = RunChild(RunFolder(library), Programmer, "file:fw.bin", "click:Button1", "ok", "ok", "ok")
         Assert.Equal("message: Not Found C:\VALMEREX_PL-200_VFD\" & library & "!!", output.Last())
         Assert.Equal(3, output.Length)
     End Sub
 
     <Fact>
     Public Sub CancelAtTheConfirmationUpgradesNothing()
-        Dim output = Lines(RunChild(RunFolder(), Programmer, "file:fw.bin", "click:Button1", "cancel", "close"))
+        Dim output = RunChild(RunFolder(), Programmer, "file:fw.bin", "click:Button1", "cancel", "close")
         Assert.Equal({"message: Use fw.bin  File To Upgrade VFD Firmware?"}, output)
     End Sub
 
     <Fact>
     Public Sub WithNoFileChosenUpgradeSaysSoAndEnds()
-        Dim output = Lines(RunChild(RunFolder(), Programmer, "nofile", "click:Button1"))
+        Dim output = RunChild(RunFolder(), Programmer, "nofile", "click:Button1")
         Assert.Equal({"message: No Select Bin File, Can't Upgrade!!"}, output)
     End Sub
 
     <Fact>
     Public Sub DeviceManagerListsTheSerialDevices()
-        Dim output = Lines(RunChild(RunFolder(), Programmer, "file:fw.bin", "click:Button3", "text:Label2", "close"))
+        Dim output = RunChild(RunFolder(), Programmer, "file:fw.bin", "click:Button3", "text:Label2", "close")
         Assert.Contains("Device Manager: Ports (COM & LPT)", output)
     End Sub
 

@@ -1,0 +1,23 @@
+Imports Xunit
+
+''' <summary>Jobs 3 and 4: sending text to the display, and clearing it.</summary>
+Public Class TextTests
+
+    <Fact>
+    Public Sub TheFirstSendClearsTheDisplayThenLaterSendsWriteOnlyText()
+        Using display As New Display()
+            RunChild(RunFolder(), SetupProgram, "ok", "set:txtSend=Hello", "click:btnSend", "set:txtSend= World", "click:btnSend", "close")
+            Assert.Equal(DisplayFound.Concat({"cleared", "line1: [" & Space(20) & "]", Blank, "line1: [Hello               ]", Blank, "line1: [Hello World         ]", Blank}),
+                         display.Shows("line1: [Hello World"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClearEmptiesTheTextAndClearsTheDisplay()
+        Using display As New Display()
+            Assert.Equal({Found, "txtSend: "}, RunChild(RunFolder(), SetupProgram, "ok", "set:txtSend=Hello", "click:Button7", "text:txtSend", "close"))
+            Assert.Equal(DisplayFound.Concat({"cleared", "line1: [" & Space(20) & "]", Blank}), display.Shows("cleared"))
+        End Using
+    End Sub
+
+End Class
