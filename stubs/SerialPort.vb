@@ -21,6 +21,10 @@ Namespace Global.System.IO.Ports
         Private ReadOnly reading As New Object
         Private context As System.Threading.SynchronizationContext
 
+        Private Declare Function tcgetattr Lib "libc" (ByVal fd As Integer, ByVal settings As Byte()) As Integer
+        Private Declare Function cfsetspeed Lib "libc" (ByVal settings As Byte(), ByVal speed As UInteger) As Integer
+        Private Declare Function tcsetattr Lib "libc" (ByVal fd As Integer, ByVal actions As Integer, ByVal settings As Byte()) As Integer
+
         Public Sub New(ByVal container As System.ComponentModel.IContainer)
             container.Add(Me)
         End Sub
@@ -44,6 +48,12 @@ Namespace Global.System.IO.Ports
 
         Public Sub Open()
             port = New System.IO.FileStream(PortName, System.IO.FileMode.Open, System.IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite, 1)
+            ' The line speed: 001 opens at 9600 or 19200, Linux's B9600 and B19200 (13 and 14).
+            Dim settings(255) As Byte
+            Dim fd As Integer = port.SafeFileHandle.DangerousGetHandle().ToInt32()
+            tcgetattr(fd, settings)
+            cfsetspeed(settings, If(BaudRate = 19200, 14UI, 13UI))
+            tcsetattr(fd, 0, settings)
             SyncLock received
                 received.Clear()
             End SyncLock

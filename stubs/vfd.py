@@ -9,22 +9,24 @@ Owns a pseudo-terminal linked at the /dev name it is given (e.g. /dev/ttyUSB0) a
     1B EF  answers 0x11 and takes the next 65 bytes as the stored parameters
     1B ED  USB firmware mode;  1B E9  UART firmware mode
     other bytes are text on its two lines of 20.
-Usage: vfd.py /dev/ttyUSB0
+It runs at the line speed stored when it starts (9600 unless given) and takes nothing sent at another.
+Usage: vfd.py /dev/ttyUSB0 [19200]
 """
 import os, signal, sys, termios, tty
 
 WIDTH = 20
+SPEEDS = {9600: (0, termios.B9600), 19200: (1, termios.B19200)}
 IDENTITY = b"D" + b"PL-200 VFD".ljust(19)
 DEFAULTS = (bytes([0x01, 0, 0]) + b"*VFD Display PL-200*".ljust(20) + b"\0"
             + b"* THANK YOU - WISH YOU HAVE A NICE DAY *".ljust(40) + b"\0")
 
 
 class Display:
-    def __init__(self, reply):
+    def __init__(self, reply, baud):
         self.reply = reply
         self.cells = [" "] * (2 * WIDTH)
         self.cursor = 0
-        self.stored = DEFAULTS
+        self.stored = bytes([baud << 4 | DEFAULTS[0]]) + DEFAULTS[1:]
         self.pending = b""
         self.download = None
 
@@ -89,7 +91,8 @@ class Display:
             self.show("mode: UART firmware upgrade")
 
 
-def main(link):
+def main(link, baud=9600):
+    index, speed = SPEEDS[baud]
     master, slave = os.openpty()
     tty.setraw(slave)
     attrs = termios.tcgetattr(slave)
@@ -99,15 +102,17 @@ def main(link):
         os.remove(link)
     os.symlink(os.ttyname(slave), link)
     signal.signal(signal.SIGTERM, lambda *_: sys.exit(0))
-    display = Display(lambda data: os.write(master, data))
+    display = Display(lambda data: os.write(master, data), index)
     display.show("ready on %s" % link)
     display.show_stored()
     try:
         while True:
-            display.feed(os.read(master, 256))
+            data = os.read(master, 256)
+            if termios.tcgetattr(slave)[5] == speed:
+                display.feed(data)
     finally:
         os.remove(link)
 
 
 if __name__ == "__main__":
-    main(sys.argv[1])
+    main(sys.argv[1], *map(int, sys.argv[2:]))

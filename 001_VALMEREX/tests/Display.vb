@@ -1,18 +1,18 @@
 Imports System.Threading
 
 ''' <summary>
-''' The display stand-in (stubs/vfd.py) on a pseudo-terminal linked at port, and what it prints.
+''' The display stand-in (stubs/vfd.py) on a pseudo-terminal linked at /dev/ttyUSB0, running at baud, and
+''' what it prints.
 ''' </summary>
 Public Class Display
     Implements IDisposable
 
     Private ReadOnly shown As New List(Of String)
     Private ReadOnly stand_in As Process
-    Private ReadOnly port As String
+    Private Const Port As String = "/dev/ttyUSB0"
 
-    Public Sub New(Optional ByVal port As String = "/dev/ttyUSB0")
-        Me.port = port
-        Dim start As New ProcessStartInfo("python3", """" & IO.Path.Combine(Top, "stubs", "vfd.py") & """ " & port)
+    Public Sub New(Optional ByVal baud As Integer = 9600)
+        Dim start As New ProcessStartInfo("python3", """" & IO.Path.Combine(Top, "stubs", "vfd.py") & """ " & Port & " " & baud)
         start.UseShellExecute = False
         start.RedirectStandardOutput = True
         stand_in = Process.Start(start)

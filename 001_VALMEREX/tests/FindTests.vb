@@ -15,6 +15,13 @@ Public Class FindTests
     End Sub
 
     <Fact>
+    Public Sub ADisplayAt19200IsFoundAtTheSecondProbe()
+        Using display As New Display(19200)
+            Assert.Equal({"message: Found PL-200 VFD: /dev/ttyUSB0 Baud Rate 19200"}, RunChild(RunFolder(), SetupProgram, "ok", "close"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StartWithNoPortSaysSoAndEnds()
         Assert.Equal({"message: No Any ComPort Device Exist!!"}, RunChild(RunFolder(), SetupProgram))
     End Sub
