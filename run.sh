@@ -22,7 +22,7 @@ for program in "002_VALMEREX/src/bin/Debug/net48/PL-200 VFD USB DFU Programmer.e
 done
 [ -n "$1" ] || exit 0
 if [ -z "$DISPLAY" ]; then
-	exec xvfb-run -a -s "-screen 0 1280x1024x24" bash "$0" "$@"
+	exec xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" bash "$0" "$@"
 fi
 cd "$run"
 export LD_LIBRARY_PATH=$run
