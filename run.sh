@@ -10,6 +10,8 @@ mkdir -p "$run"
 gcc -shared -fPIC -o "$run/${dir}lmdfu.dll" "$top/stubs/lmdfu.c"
 cp "$top/stubs/lmusbdll.dll" "$run/${dir}lmusbdll.dll"
 cp "$top/stubs/cmd" "$run/cmd"
+# The file dialogs' InitialDirectory C:\VALMEREX_PL-200_VFD\ is the run folder itself.
+ln -sfn . "$run/$dir"
 # Mono's process start turns the backslashes of 001's Shell line into slashes: the programmers are
 # started as C:/VALMEREX_PL-200_VFD/..., which leads back to the same files.
 mkdir -p "$run/C:/VALMEREX_PL-200_VFD"
