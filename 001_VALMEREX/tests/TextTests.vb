@@ -7,7 +7,7 @@ Public Class TextTests
     Public Sub TheFirstSendClearsTheDisplayThenLaterSendsWriteOnlyText()
         Using display As New Display()
             RunChild(RunFolder(), SetupProgram, "ok", "set:txtSend=Hello", "click:btnSend", "set:txtSend= World", "click:btnSend", "close")
-            Assert.Equal(DisplayFound.Concat({"cleared", "line1: [" & Space(20) & "]", Blank, "line1: [Hello               ]", Blank, "line1: [Hello World         ]", Blank}),
+            Assert.Equal(DisplayFound.Concat({"cleared", "line1: [" & Space(20) & "]", EmptyLine2, "line1: [Hello               ]", EmptyLine2, "line1: [Hello World         ]", EmptyLine2}),
                          display.Shows("line1: [Hello World"))
         End Using
     End Sub
@@ -16,7 +16,7 @@ Public Class TextTests
     Public Sub ClearEmptiesTheTextAndClearsTheDisplay()
         Using display As New Display()
             Assert.Equal({Found, "txtSend: "}, RunChild(RunFolder(), SetupProgram, "ok", "set:txtSend=Hello", "click:Button7", "text:txtSend", "close"))
-            Assert.Equal(DisplayFound.Concat({"cleared", "line1: [" & Space(20) & "]", Blank}), display.Shows("cleared"))
+            Assert.Equal(DisplayFound.Concat({"cleared", "line1: [" & Space(20) & "]", EmptyLine2}), display.Shows("cleared"))
         End Using
     End Sub
 

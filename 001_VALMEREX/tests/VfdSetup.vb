@@ -11,6 +11,6 @@ Module VfdSetup
         "stored: baud 0 mode 1 font 0 line1 [*VFD Display PL-200*] line2 [* THANK YOU - WISH YOU HAVE A NICE DAY *]",
         "line1: [  PL-200 VFD Setup  ]", "line2: [                    ]"}
 
-    Public ReadOnly Blank As String = "line2: [" & Space(20) & "]"
+    Public ReadOnly EmptyLine2 As String = "line2: [" & Space(20) & "]"
 
 End Module
