@@ -95,8 +95,8 @@ Public Class Form1
             cmbCOM.Sorted = True
             cmbCOM.SelectedIndex = 0
             RS232.PortName = cmbCOM.SelectedItem.ToString
-            ' This is the only place to_dll_com_port_data is set. A later change to cmbCOM has no
-            ' effect on it, because cmbCOM_SelectedIndexChanged is empty.
+            ' to_dll_com_port_data starts at the first port; cmbCOM_SelectedIndexChanged sets it
+            ' again to each port the user chooses later.
             to_dll_com_port_data = cmbCOM.SelectedItem.ToString
         End If
 
@@ -459,7 +459,7 @@ Public Class Form1
     End Sub
 
     Private Sub cmbCOM_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCOM.SelectedIndexChanged
-
+        to_dll_com_port_data = cmbCOM.SelectedItem.ToString
     End Sub
 
     Private Sub ComboBox4_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox4.SelectedIndexChanged

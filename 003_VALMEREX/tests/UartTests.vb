@@ -28,6 +28,16 @@ Public Class UartTests
     End Sub
 
     <Fact>
+    Public Sub UpgradeGoesToThePortChosenInComPortSelect()
+        Using display As New Display()
+            Dim output = RunChild(RunFolder(), Programmer, "file:fw.bin", "text:cmbCOM", "set:cmbCOM=/dev/ttyUSB0", "click:Button1", "ok", "ok", "ok", "ok")
+            Assert.NotEqual("cmbCOM: /dev/ttyUSB0", output(0))
+            Assert.Equal("message: ComPort: /dev/ttyUSB0", output(2))
+            Assert.Equal(8, output.Count(Function(l) l.StartsWith("lmdfu: UART stage ") AndAlso l.EndsWith(" on /dev/ttyUSB0: ok")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AFileTheLibraryCannotUseFailsAtTheFirstStage()
         Dim output = RunChild(RunFolder(), Programmer, "file:empty.bin", "click:Button1", "ok", "ok", "ok", "ok")
         Assert.Equal("message: Firmware Upgrade Fail!! Please Restart VFD And Upgrade Again!!", output.Last())
