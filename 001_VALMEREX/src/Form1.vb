@@ -7,8 +7,8 @@ Public Class Form1
     Private had_load_binfile As Integer = 0
     Private x_result As Byte = &HAA
     ''' <summary>
-    ''' There are 11 slots, indices 0 to 10, filled with port names in the order GetPortNames
-    ''' returns them.
+    ''' There are 11 slots, indices 0 to 10, and more as needed, filled with port names in the order
+    ''' GetPortNames returns them.
     ''' </summary>
     Private ExistArray(10) As String
     Private real_exist_com_ports As Integer = 0
@@ -67,6 +67,7 @@ Public Class Form1
         ' separately and is not used for scanning.
         For Each serial_Port In SerialPort.GetPortNames
             cmbCOM.Items.Add(serial_Port)
+            If real_exist_com_ports = ExistArray.Length Then ReDim Preserve ExistArray(real_exist_com_ports)
             ExistArray(real_exist_com_ports) = serial_Port
             real_exist_com_ports = real_exist_com_ports + 1
         Next
@@ -99,7 +100,13 @@ Public Class Form1
         RS232.Encoding = System.Text.Encoding.ASCII
 
         If (Not RS232.IsOpen) Then
-            RS232.Open()
+            Try
+                RS232.Open()
+            Catch ex As Exception
+                ' A port that cannot be opened gets no probe, and Timer1 moves on to the next rate
+                ' or port.
+                Exit Sub
+            End Try
         End If
 
         array_byte_send(0) = &H1B
@@ -505,7 +512,7 @@ Public Class Form1
 
                 MsgBox("Upload O.K.!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "PL-200 VFD")
 
-            ElseIf (size_receive = 20 And bufff_receive(0) = &H44) Then
+            ElseIf (size_receive = 20 AndAlso bufff_receive(0) = &H44) Then
 
                 txtReceive.Text = txtReceive.Text + comData
 
@@ -672,7 +679,7 @@ Public Class Form1
                 ' Button4 and Button7 reset the flag.
                 clr_first = 1
 
-            ElseIf (size_receive = 1 And bufff_receive(0) = &H11) Then
+            ElseIf (size_receive = 1 AndAlso bufff_receive(0) = &H11) Then
 
                 Dim ComboBox1_Num As Byte
                 Dim ComboBox2_Num As Byte
@@ -1163,8 +1170,10 @@ br1:
                     real_exist_com_ports = 0
                     scan_index = 0
 
+                    cmbCOM.Items.Clear()
                     For Each serial_Port In SerialPort.GetPortNames
                         cmbCOM.Items.Add(serial_Port)
+                        If real_exist_com_ports = ExistArray.Length Then ReDim Preserve ExistArray(real_exist_com_ports)
                         ExistArray(real_exist_com_ports) = serial_Port
                         real_exist_com_ports = real_exist_com_ports + 1
                     Next
@@ -1180,7 +1189,11 @@ br1:
                     RS232.Encoding = System.Text.Encoding.ASCII
 
                     If (Not RS232.IsOpen) Then
-                        RS232.Open()
+                        Try
+                            RS232.Open()
+                        Catch ex As Exception
+                            Exit Sub
+                        End Try
                     End If
 
                     array_byte_send(0) = &H1B
@@ -1206,7 +1219,11 @@ br1:
                 RS232.Encoding = System.Text.Encoding.ASCII
 
                 If (Not RS232.IsOpen) Then
-                    RS232.Open()
+                    Try
+                        RS232.Open()
+                    Catch ex As Exception
+                        Exit Sub
+                    End Try
                 End If
 
                 array_byte_send(0) = &H1B
@@ -1245,7 +1262,7 @@ br1:
             length = limit_max
 
             If TextBox1.Text.Length > length Then
-                TextBox1.Text = TextBox1.Text.Remove(limit_max, 0)
+                TextBox1.Text = TextBox1.Text.Remove(limit_max)
             End If
 
             c = GetStringLength_1(TextBox1.Text)
@@ -1271,7 +1288,7 @@ br1:
             length = limit_max
 
             If TextBox2.Text.Length > length Then
-                TextBox2.Text = TextBox2.Text.Remove(limit_max, 0)
+                TextBox2.Text = TextBox2.Text.Remove(limit_max)
             End If
 
             c = GetStringLength_2(TextBox2.Text)
@@ -1524,8 +1541,10 @@ br1:
             scan_index = 0
 
 
+            cmbCOM.Items.Clear()
             For Each serial_Port In SerialPort.GetPortNames
                 cmbCOM.Items.Add(serial_Port)
+                If real_exist_com_ports = ExistArray.Length Then ReDim Preserve ExistArray(real_exist_com_ports)
                 ExistArray(real_exist_com_ports) = serial_Port
                 real_exist_com_ports = real_exist_com_ports + 1
             Next
@@ -1544,7 +1563,11 @@ br1:
             RS232.StopBits = 1
             RS232.Encoding = System.Text.Encoding.ASCII
 
-            RS232.Open()
+            Try
+                RS232.Open()
+            Catch ex As Exception
+                Exit Sub
+            End Try
 
             array_byte_send(0) = &H1B
             array_byte_send(1) = &HEC

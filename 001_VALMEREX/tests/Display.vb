@@ -43,3 +43,24 @@ Public Class Display
     End Sub
 
 End Class
+
+''' <summary>Serial port names that lead to no device, as an adapter's that was unplugged, for as long as this lives.</summary>
+Public Class GonePorts
+    Implements IDisposable
+
+    Private ReadOnly names As String()
+
+    Public Sub New(ByVal ParamArray names As String())
+        Me.names = names
+        For Each name In names
+            Process.Start("ln", "-sfn nowhere " & name).WaitForExit()
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each name In names
+            IO.File.Delete(name)
+        Next
+    End Sub
+
+End Class

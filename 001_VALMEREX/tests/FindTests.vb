@@ -22,6 +22,20 @@ Public Class FindTests
     End Sub
 
     <Fact>
+    Public Sub StartWithTwelvePortsFindsTheDisplay()
+        Using display As New Display(), ports As New GonePorts(Enumerable.Range(1, 11).Select(Function(i) "/dev/ttyUSB" & i).ToArray())
+            Assert.Equal({Found}, RunChild(RunFolder(), SetupProgram, "ok", "close"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub APortThatCannotBeOpenedIsPassedOver()
+        Using display As New Display(), ports As New GonePorts("/dev/ttyACM0")
+            Assert.Equal({Found}, RunChild(RunFolder(), SetupProgram, "ok", "close"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StartWithNoPortSaysSoAndEnds()
         Assert.Equal({"message: No Any ComPort Device Exist!!"}, RunChild(RunFolder(), SetupProgram))
     End Sub
