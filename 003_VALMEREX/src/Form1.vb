@@ -22,7 +22,7 @@ Public Class Form1
     Dim x_result As Byte = &HAA
     Dim had_show_upgrade_fail As Byte = 0
     ''' <summary>
-    ''' Indices run from 0 to 10, so at most eleven port names can be stored.
+    ''' Indices run from 0 to 10 at first; Form1_Load adds more when there are more port names.
     ''' </summary>
     Dim ExistArray(10) As String
     Dim real_exist_com_ports As Integer = 0
@@ -72,6 +72,7 @@ Public Class Form1
             For Each port In IO.Ports.SerialPort.GetPortNames()
                 cmbCOM.Items.Add(port)
 
+                If real_exist_com_ports = ExistArray.Length Then ReDim Preserve ExistArray(real_exist_com_ports)
                 ExistArray(real_exist_com_ports) = port
                 real_exist_com_ports = real_exist_com_ports + 1
 

@@ -13,6 +13,14 @@ Public Class UartTests
     End Sub
 
     <Fact>
+    Public Sub StartListsMoreThanElevenPorts()
+        Using ports As New GonePorts(Enumerable.Range(1, 12).Select(Function(i) "/dev/ttyUSB" & i).ToArray())
+            Dim output = RunChild(RunFolder(), Programmer, "file:fw.bin", "text:cmbCOM", "close")
+            Assert.Equal({"cmbCOM: " & IO.Ports.SerialPort.GetPortNames().OrderBy(Function(p) p).First()}, output)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UpgradeRunsEveryStageAndSaysOK()
         Dim output = RunChild(RunFolder(), Programmer, "file:fw.bin", "text:cmbCOM", "click:Button1", "ok", "ok", "ok", "ok")
         Dim port = output(0).Substring("cmbCOM: ".Length)
