@@ -98,14 +98,12 @@ namespace VALMEREX
 			set
 			{
 				SerialDataReceivedEventHandler value2 = new SerialDataReceivedEventHandler(this.RS232_DataReceived);
-				bool flag = this._RS232 != null;
-				if (flag)
+				if (this._RS232 != null)
 				{
 					this._RS232.DataReceived -= value2;
 				}
 				this._RS232 = value;
-				bool flag2 = this._RS232 != null;
-				if (flag2)
+				if (this._RS232 != null)
 				{
 					this._RS232.DataReceived += value2;
 				}
@@ -122,14 +120,12 @@ namespace VALMEREX
 			set
 			{
 				EventHandler value2 = new EventHandler(this.Button1_Click);
-				bool flag = this._Button1 != null;
-				if (flag)
+				if (this._Button1 != null)
 				{
 					this._Button1.Click -= value2;
 				}
 				this._Button1 = value;
-				bool flag2 = this._Button1 != null;
-				if (flag2)
+				if (this._Button1 != null)
 				{
 					this._Button1.Click += value2;
 				}
@@ -146,14 +142,12 @@ namespace VALMEREX
 			set
 			{
 				EventHandler value2 = new EventHandler(this.Timer1_Tick);
-				bool flag = this._Timer1 != null;
-				if (flag)
+				if (this._Timer1 != null)
 				{
 					this._Timer1.Tick -= value2;
 				}
 				this._Timer1 = value;
-				bool flag2 = this._Timer1 != null;
-				if (flag2)
+				if (this._Timer1 != null)
 				{
 					this._Timer1.Tick += value2;
 				}
@@ -183,14 +177,12 @@ namespace VALMEREX
 			set
 			{
 				CancelEventHandler value2 = new CancelEventHandler(this.OpenFileDialog1_FileOk);
-				bool flag = this._OpenFileDialog != null;
-				if (flag)
+				if (this._OpenFileDialog != null)
 				{
 					this._OpenFileDialog.FileOk -= value2;
 				}
 				this._OpenFileDialog = value;
-				bool flag2 = this._OpenFileDialog != null;
-				if (flag2)
+				if (this._OpenFileDialog != null)
 				{
 					this._OpenFileDialog.FileOk += value2;
 				}
@@ -222,16 +214,14 @@ namespace VALMEREX
 				DoWorkEventHandler value2 = new DoWorkEventHandler(this.BackgroundWorker1_DoWork);
 				RunWorkerCompletedEventHandler value3 = new RunWorkerCompletedEventHandler(this.BackgroundWorker1_RunWorkerCompleted);
 				ProgressChangedEventHandler value4 = new ProgressChangedEventHandler(this.BackgroundWorker1_ProgressChanged);
-				bool flag = this._BackgroundWorker1 != null;
-				if (flag)
+				if (this._BackgroundWorker1 != null)
 				{
 					this._BackgroundWorker1.DoWork -= value2;
 					this._BackgroundWorker1.RunWorkerCompleted -= value3;
 					this._BackgroundWorker1.ProgressChanged -= value4;
 				}
 				this._BackgroundWorker1 = value;
-				bool flag2 = this._BackgroundWorker1 != null;
-				if (flag2)
+				if (this._BackgroundWorker1 != null)
 				{
 					this._BackgroundWorker1.DoWork += value2;
 					this._BackgroundWorker1.RunWorkerCompleted += value3;
@@ -250,14 +240,12 @@ namespace VALMEREX
 			set
 			{
 				EventHandler value2 = new EventHandler(this.ProgressBar1_Click);
-				bool flag = this._ProgressBar1 != null;
-				if (flag)
+				if (this._ProgressBar1 != null)
 				{
 					this._ProgressBar1.Click -= value2;
 				}
 				this._ProgressBar1 = value;
-				bool flag2 = this._ProgressBar1 != null;
-				if (flag2)
+				if (this._ProgressBar1 != null)
 				{
 					this._ProgressBar1.Click += value2;
 				}
@@ -326,8 +314,7 @@ namespace VALMEREX
 		{
 			try
 			{
-				bool flag = disposing && this.components != null;
-				if (flag)
+				if (disposing && this.components != null)
 				{
 					this.components.Dispose();
 				}
@@ -475,12 +462,10 @@ namespace VALMEREX
 			this.OpenFileDialog.Title = "Open File";
 			this.OpenFileDialog.InitialDirectory = "C:\\VALMEREX_PL-200_VFD\\";
 			this.OpenFileDialog.Filter = "Bin files(*.bin)|*.bin";
-			bool flag = this.OpenFileDialog.ShowDialog() == DialogResult.OK;
-			if (flag)
+			if (this.OpenFileDialog.ShowDialog() == DialogResult.OK)
 			{
 				StreamReader sr = new StreamReader(this.OpenFileDialog.FileName);
 				this.binname = Path.GetFileName(this.OpenFileDialog.FileName);
-				int i = Conversions.ToInteger(this.binname.Length.ToString());
 				this.had_load_binfile = 1;
 				sr.Close();
 				this.Label1.Visible = true;
@@ -490,8 +475,7 @@ namespace VALMEREX
 
 		private void RS232_DataReceived(object sender, SerialDataReceivedEventArgs e)
 		{
-			bool flag = e.EventType != SerialData.Chars;
-			if (!flag)
+			if (e.EventType == SerialData.Chars)
 			{
 				string indata = this.RS232.ReadExisting();
 				this.DisplayText(indata);
@@ -500,19 +484,16 @@ namespace VALMEREX
 
 		private void DisplayText(string comData)
 		{
-			bool invokeRequired = this.txtReceive.InvokeRequired;
-			if (invokeRequired)
+			if (this.txtReceive.InvokeRequired)
 			{
-				Form1.SetTextCallback d = new Form1.SetTextCallback(this.DisplayText);
+				SetTextCallback d = new SetTextCallback(this.DisplayText);
 				this.Invoke(d, new object[] { comData });
 			}
 			else
 			{
 				byte[] str_data = Encoding.Default.GetBytes(comData);
-				int j = str_data.Length;
-				int i = j - 1;
-				string[] strArray = new string[i + 1];
-				for (int k = 0; k <= i; k++)
+				string[] strArray = new string[str_data.Length];
+				for (int k = 0; k < str_data.Length; k++)
 				{
 					strArray[k] = str_data[k].ToString("x2");
 				}
@@ -528,16 +509,13 @@ namespace VALMEREX
 		[MethodImpl(MethodImplOptions.NoOptimization | MethodImplOptions.NoInlining)]
 		private void Button1_Click(object sender, EventArgs e)
 		{
-			bool flag = this.had_load_binfile == 1;
-			if (flag)
+			if (this.had_load_binfile == 1)
 			{
 				this.Button1.BackColor = Color.Red;
 				MsgBoxResult r1 = Interaction.MsgBox("Use " + this.binname + "\r File To Upgrade VFD Firmware?", MsgBoxStyle.OkCancel | MsgBoxStyle.Information, "PL-200 VFD");
-				bool flag2 = r1 == MsgBoxResult.Ok;
-				if (flag2)
+				if (r1 == MsgBoxResult.Ok)
 				{
-					bool flag3 = Operators.CompareString(FileSystem.Dir("C:\\VALMEREX_PL-200_VFD\\lmdfu.dll", FileAttribute.Normal), "", false) == 0;
-					if (flag3)
+					if (Operators.CompareString(FileSystem.Dir("C:\\VALMEREX_PL-200_VFD\\lmdfu.dll", FileAttribute.Normal), "", false) == 0)
 					{
 						this.Button1.BackColor = Color.WhiteSmoke;
 						Interaction.MsgBox("Not Found C:\\VALMEREX_PL-200_VFD\\lmdfu.dll!!", MsgBoxStyle.OkOnly, "PL-200 VFD");
@@ -545,8 +523,7 @@ namespace VALMEREX
 					}
 					else
 					{
-						bool flag4 = Operators.CompareString(FileSystem.Dir("C:\\VALMEREX_PL-200_VFD\\lmusbdll.dll", FileAttribute.Normal), "", false) == 0;
-						if (flag4)
+						if (Operators.CompareString(FileSystem.Dir("C:\\VALMEREX_PL-200_VFD\\lmusbdll.dll", FileAttribute.Normal), "", false) == 0)
 						{
 							this.Button1.BackColor = Color.WhiteSmoke;
 							Interaction.MsgBox("Not Found C:\\VALMEREX_PL-200_VFD\\lmusbdll.dll!!", MsgBoxStyle.OkOnly, "PL-200 VFD");
@@ -557,8 +534,7 @@ namespace VALMEREX
 							Interaction.MsgBox("Don't Unplug USB Connect During The Upgrade!!", MsgBoxStyle.Information, "PL-200 VFD");
 							this.BackgroundWorker1.RunWorkerAsync();
 							this.x_result = MWL_Execute_DFU_USB(ref this.binname);
-							bool flag5 = this.x_result == 0;
-							if (flag5)
+							if (this.x_result == 0)
 							{
 								this.ProgressBar1.Visible = true;
 							}
@@ -595,15 +571,13 @@ namespace VALMEREX
 		private void BackgroundWorker1_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
 		{
 			this.bar_count = 1;
-			bool flag = this.x_result == 0;
-			if (flag)
+			if (this.x_result == 0)
 			{
 				this.Button1.BackColor = Color.LimeGreen;
 				Interaction.MsgBox("Firmware Upgrade O.K.! Please Restart VFD!", MsgBoxStyle.Information, "PL-200 VFD");
 				ProjectData.EndApp();
 			}
-			bool flag2 = this.x_result != 0 && this.had_load_binfile == 1;
-			if (flag2)
+			if (this.x_result != 0 && this.had_load_binfile == 1)
 			{
 				this.Button1.BackColor = Color.Blue;
 				Interaction.MsgBox("Firmware Upgrade Fail!!\rPlease Restart VFD And Upgrade Again!!", MsgBoxStyle.Information, "PL-200 VFD");
@@ -617,12 +591,10 @@ namespace VALMEREX
 
 		private void Timer1_Tick(object sender, EventArgs e)
 		{
-			bool flag = this.bar_count != 0;
-			if (flag)
+			if (this.bar_count != 0)
 			{
 				this.bar_count = checked(this.bar_count + 1);
-				bool flag2 = this.bar_count == 10;
-				if (flag2)
+				if (this.bar_count == 10)
 				{
 					this.ProgressBar1.Visible = false;
 					this.bar_count = 0;
