@@ -93,10 +93,9 @@ Public Class Form1
         ' ports and rates.
         RS232.PortName = ExistArray(scan_index)
         RS232.BaudRate = 9600
-        ' Parity 0 is Parity.None and StopBits 1 is StopBits.One.
-        RS232.Parity = 0
+        RS232.Parity = Parity.None
         RS232.DataBits = 8
-        RS232.StopBits = 1
+        RS232.StopBits = StopBits.One
         RS232.Encoding = System.Text.Encoding.ASCII
 
         If (Not RS232.IsOpen) Then
@@ -1183,9 +1182,9 @@ br1:
 
                     RS232.PortName = ExistArray(scan_index)
                     RS232.BaudRate = 9600
-                    RS232.Parity = 0
+                    RS232.Parity = Parity.None
                     RS232.DataBits = 8
-                    RS232.StopBits = 1
+                    RS232.StopBits = StopBits.One
                     RS232.Encoding = System.Text.Encoding.ASCII
 
                     If (Not RS232.IsOpen) Then
@@ -1213,9 +1212,9 @@ br1:
                 Else
                     RS232.BaudRate = 19200
                 End If
-                RS232.Parity = 0
+                RS232.Parity = Parity.None
                 RS232.DataBits = 8
-                RS232.StopBits = 1
+                RS232.StopBits = StopBits.One
                 RS232.Encoding = System.Text.Encoding.ASCII
 
                 If (Not RS232.IsOpen) Then
@@ -1518,9 +1517,8 @@ br1:
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
 
-        ' This compares a Boolean with 0: False equals 0, so the scan restarts only while the port
-        ' is closed, as after Button6.
-        If (RS232.IsOpen) = 0 Then
+        ' The scan restarts only while the port is closed, as after Button6.
+        If Not RS232.IsOpen Then
 
 
             Dim i, j As Integer
@@ -1558,9 +1556,9 @@ br1:
 
             RS232.PortName = ExistArray(scan_index)
             RS232.BaudRate = 9600
-            RS232.Parity = 0
+            RS232.Parity = Parity.None
             RS232.DataBits = 8
-            RS232.StopBits = 1
+            RS232.StopBits = StopBits.One
             RS232.Encoding = System.Text.Encoding.ASCII
 
             Try

@@ -159,9 +159,8 @@ Public Class Form1
             Button1.BackColor = Color.Red
             upgrade_result = MsgBox("Use " + binname + Chr(13) + " File To Upgrade VFD Firmware?", vbOKCancel + vbInformation, "PL-200 VFD")
 
-            ' MsgBox returns 1 (vbOK) for OK. Cancel leads to the Else branch, which only resets
-            ' the colour.
-            If upgrade_result = 1 Then
+            ' Cancel leads to the Else branch, which only resets the colour.
+            If upgrade_result = vbOK Then
 
                 ' The baud rate is fixed at 115200, whatever ComboBox4 shows.
                 to_dll_baud_rate_data = 115200
@@ -473,9 +472,8 @@ Public Class Form1
 
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        ' Style 2 runs the cmd window minimized with focus. start lets cmd exit while Device
-        ' Manager stays open.
-        Shell("cmd /c start devmgmt.msc ", 2)
+        ' start lets cmd exit while Device Manager stays open.
+        Shell("cmd /c start devmgmt.msc ", AppWinStyle.MinimizedFocus)
 
     End Sub
 End Class
