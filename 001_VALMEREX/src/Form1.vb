@@ -36,7 +36,6 @@ Public Class Form1
 
         Dim serial_Port As String
         Dim array_byte_send(1) As Byte
-        Dim i As Integer
 
         txtSend.Text = ""
         TextBox1.Text = ""
@@ -197,12 +196,9 @@ Public Class Form1
 
             Dim array_byte_data1 As Byte
             Dim array_byte_data2 As Byte
-            Dim array_byte_data_a() As Byte
             Dim array_byte_data2_a() As Byte
-            Dim str_ascii_1 As String
-            Dim str_ascii_2 As String
 
-            Dim j, k, a, b As Integer
+            Dim j, a As Integer
             Dim c As Integer
 
             For i = 0 To size_receive - 1
@@ -257,7 +253,6 @@ Public Class Form1
                 TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(21))
                 TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(22))
 
-                ReDim array_byte_temp(19)
                 array_byte_temp = System.Text.Encoding.ASCII.GetBytes(TextBox1.Text)
 
                 ' a is the length up to the last non-space, so keeping only the first a bytes
@@ -377,7 +372,6 @@ Public Class Form1
                 TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(62))
                 TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(63))
 
-                ReDim array_byte_data2_a(39)
                 array_byte_data2_a = System.Text.Encoding.ASCII.GetBytes(TextBox2.Text)
 
                 a = GetStringLength_2_upload(TextBox2.Text)
@@ -690,16 +684,13 @@ Public Class Form1
                 ' index. Baud 1 with mode 3 gives &H13.
                 ComboBox1_Num = CByte(ComboBox1.SelectedIndex << 4)
                 ComboBox2_Num = CByte(ComboBox2.SelectedIndex)
-                array_byte_temp = ComboBox1_Num Or ComboBox2_Num
-                array_byte_send(0) = CByte(array_byte_temp)
+                array_byte_send(0) = ComboBox1_Num Or ComboBox2_Num
                 RS232.Write(array_byte_send, 0, 1)
 
-                array_byte_temp = ComboBox3.SelectedIndex
-                array_byte_send(0) = CByte(array_byte_temp)
+                array_byte_send(0) = CByte(ComboBox3.SelectedIndex)
                 RS232.Write(array_byte_send, 0, 1)
 
-                array_byte_temp = 0
-                array_byte_send(0) = CByte(array_byte_temp)
+                array_byte_send(0) = 0
                 RS232.Write(array_byte_send, 0, 1)
 
                 ' The packet is 1 packed byte, 1 font byte, 1 zero, 20 line-1 bytes, 1 zero, 40
@@ -719,15 +710,12 @@ Public Class Form1
                 ' zero times and no padding is written.
                 If Enter_num Then
                     For i = 0 To Enter_num - 1
-                        j = 19 - i
-                        array_byte_temp = &H20
-                        array_byte_send(0) = CByte(array_byte_temp)
+                        array_byte_send(0) = &H20
                         RS232.Write(array_byte_send, 0, 1)
                     Next
                 End If
 
-                array_byte_temp = 0
-                array_byte_send(0) = CByte(array_byte_temp)
+                array_byte_send(0) = 0
                 RS232.Write(array_byte_send, 0, 1)
 
                 array_byte_temp_ascii2 = System.Text.Encoding.ASCII.GetBytes(TextBox2.Text)
@@ -739,15 +727,12 @@ Public Class Form1
                 Next
                 If Enter_num Then
                     For i = 0 To Enter_num - 1
-                        j = 39 - i
-                        array_byte_temp = &H20
-                        array_byte_send(0) = CByte(array_byte_temp)
+                        array_byte_send(0) = &H20
                         RS232.Write(array_byte_send, 0, 1)
                     Next
                 End If
 
-                array_byte_temp = 0
-                array_byte_send(0) = CByte(array_byte_temp)
+                array_byte_send(0) = 0
                 RS232.Write(array_byte_send, 0, 1)
 
                 MsgBox("Download O.K.!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "PL-200 VFD")
@@ -760,7 +745,6 @@ Public Class Form1
                 Dim temp_a As Integer
                 Dim temp_b As Integer
 
-                Dim cnt_Space As Integer
                 Dim insert_i_num As Integer
 
                 temp_a = 0
@@ -1127,7 +1111,6 @@ br1:
         Dim i, j As Integer
         Dim array_byte_send(1) As Byte
         Dim serial_Port As String
-        Dim length_i As Integer
 
         count = count + 1
 
@@ -1257,10 +1240,8 @@ br1:
             Dim c As Integer
 
             Dim limit_max As Integer = 20
-            Dim length As Integer
-            length = limit_max
 
-            If TextBox1.Text.Length > length Then
+            If TextBox1.Text.Length > limit_max Then
                 TextBox1.Text = TextBox1.Text.Remove(limit_max)
             End If
 
@@ -1283,10 +1264,8 @@ br1:
             Dim c As Integer
 
             Dim limit_max As Integer = 40
-            Dim length As Integer
-            length = limit_max
 
-            If TextBox2.Text.Length > length Then
+            If TextBox2.Text.Length > limit_max Then
                 TextBox2.Text = TextBox2.Text.Remove(limit_max)
             End If
 
@@ -1492,11 +1471,7 @@ br1:
 
         ascii_in = "A"
 
-        Dim xxx As String
-
-        xxx = test(ascii_in)
-
-        txtSend.Text = txtSend.Text + xxx
+        txtSend.Text = txtSend.Text + test(ascii_in)
 
         Dim ascii_output As Byte
 
@@ -1507,8 +1482,7 @@ br1:
     End Sub
 
     Function test(ByVal data As String)
-        Dim ascii_return As String = data
-        Return ascii_return
+        Return data
     End Function
 
     Private Sub OpenFileDialog1_FileOk(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles OpenFileDialog1.FileOk
@@ -1521,10 +1495,8 @@ br1:
         If Not RS232.IsOpen Then
 
 
-            Dim i, j As Integer
             Dim array_byte_send(1) As Byte
             Dim serial_Port As String
-            Dim length_i As Integer
 
             ' Setting find_vfd to 0 re-arms the change handlers that blank the fields until a
             ' display answers again.

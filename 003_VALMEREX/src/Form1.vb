@@ -59,8 +59,6 @@ Public Class Form1
             fileReader = New System.IO.StreamReader(OpenFileDialog.FileName)
             ' Only the file name, without its folder, is kept and passed to stage 0.
             binname = System.IO.Path.GetFileName(OpenFileDialog.FileName)
-            Dim name_len As Integer
-            name_len = binname.Length.ToString
             had_load_binfile = 1
             fileReader.Close()
 
@@ -368,8 +366,6 @@ Public Class Form1
             Dim fileReader As System.IO.StreamReader
             fileReader = New System.IO.StreamReader(OpenFileDialog.FileName)
             binname = System.IO.Path.GetFileName(OpenFileDialog.FileName)
-            Dim name_len As Integer
-            name_len = binname.Length.ToString
             had_load_binfile = 1
             fileReader.Close()
 
