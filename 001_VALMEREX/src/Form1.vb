@@ -189,8 +189,8 @@ Public Class Form1
 
             ' comData came from ReadExisting with ASCII encoding, so every character is at most
             ' &H7F and maps to one byte here. A received byte above &H7F shows up as &H3F.
-            Dim bufff_receive() As Byte = System.Text.Encoding.Default.GetBytes(comData)
-            Dim size_receive = bufff_receive.Length
+            Dim buff_receive() As Byte = System.Text.Encoding.Default.GetBytes(comData)
+            Dim size_receive = buff_receive.Length
             Dim bytes_as_strings(size_receive - 1) As String
             Dim i As Integer
 
@@ -202,7 +202,7 @@ Public Class Form1
             Dim c As Integer
 
             For i = 0 To size_receive - 1
-                bytes_as_strings(i) = bufff_receive(i).ToString("x2")
+                bytes_as_strings(i) = buff_receive(i).ToString("x2")
             Next
 
             Dim message As String = String.Join(" ", bytes_as_strings)
@@ -220,38 +220,38 @@ Public Class Form1
                 ' is ComboBox2 (command mode). For example, &H13 gives baud index 1 and mode index
                 ' 3. SelectedIndex throws ArgumentOutOfRangeException if a nibble is past the item
                 ' count (2 baud entries, 10 modes).
-                array_byte_data1 = CByte(bufff_receive(0) >> 4)
-                array_byte_data2 = CByte(bufff_receive(0) And &HF)
+                array_byte_data1 = CByte(buff_receive(0) >> 4)
+                array_byte_data2 = CByte(buff_receive(0) And &HF)
 
                 ComboBox1.SelectedIndex = array_byte_data1
                 ComboBox2.SelectedIndex = array_byte_data2
                 ' Byte 1 is the font index (16 entries). Byte 2 is not read; the download writes a
                 ' zero there.
-                ComboBox3.SelectedIndex = bufff_receive(1)
+                ComboBox3.SelectedIndex = buff_receive(1)
 
                 TextBox1.Text = ""
 
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(3))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(3))
 
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(4))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(5))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(6))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(7))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(8))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(9))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(10))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(11))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(12))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(13))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(14))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(15))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(16))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(17))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(18))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(19))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(20))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(21))
-                TextBox1.Text = TextBox1.Text + ChrW(bufff_receive(22))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(4))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(5))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(6))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(7))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(8))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(9))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(10))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(11))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(12))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(13))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(14))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(15))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(16))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(17))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(18))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(19))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(20))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(21))
+                TextBox1.Text = TextBox1.Text + ChrW(buff_receive(22))
 
                 array_byte_temp = System.Text.Encoding.ASCII.GetBytes(TextBox1.Text)
 
@@ -331,46 +331,46 @@ Public Class Form1
 
                 TextBox2.Text = ""
 
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(24))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(25))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(26))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(27))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(28))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(29))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(30))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(31))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(32))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(33))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(34))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(35))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(36))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(37))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(38))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(39))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(40))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(41))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(42))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(43))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(44))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(45))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(46))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(47))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(48))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(49))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(50))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(51))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(52))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(53))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(54))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(55))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(56))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(57))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(58))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(59))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(60))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(61))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(62))
-                TextBox2.Text = TextBox2.Text + ChrW(bufff_receive(63))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(24))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(25))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(26))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(27))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(28))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(29))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(30))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(31))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(32))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(33))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(34))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(35))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(36))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(37))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(38))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(39))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(40))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(41))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(42))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(43))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(44))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(45))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(46))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(47))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(48))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(49))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(50))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(51))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(52))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(53))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(54))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(55))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(56))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(57))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(58))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(59))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(60))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(61))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(62))
+                TextBox2.Text = TextBox2.Text + ChrW(buff_receive(63))
 
                 array_byte_data2_a = System.Text.Encoding.ASCII.GetBytes(TextBox2.Text)
 
@@ -505,7 +505,7 @@ Public Class Form1
 
                 MsgBox("Upload O.K.!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "PL-200 VFD")
 
-            ElseIf (size_receive = 20 AndAlso bufff_receive(0) = &H44) Then
+            ElseIf (size_receive = 20 AndAlso buff_receive(0) = &H44) Then
 
                 txtReceive.Text = txtReceive.Text + comData
 
@@ -672,11 +672,11 @@ Public Class Form1
                 ' Button4 and Button7 reset the flag.
                 clr_first = 1
 
-            ElseIf (size_receive = 1 AndAlso bufff_receive(0) = &H11) Then
+            ElseIf (size_receive = 1 AndAlso buff_receive(0) = &H11) Then
 
                 Dim ComboBox1_Num As Byte
                 Dim ComboBox2_Num As Byte
-                Dim array_byte_temp As Int32
+                Dim text_length As Int32
                 Dim array_byte_send(1) As Byte
                 Dim Enter_num As Int32
 
@@ -700,9 +700,9 @@ Public Class Form1
                 Dim array_byte_temp_ascii2(39) As Byte
 
                 array_byte_temp_ascii = System.Text.Encoding.ASCII.GetBytes(TextBox1.Text)
-                array_byte_temp = TextBox1.Text.Length
-                Enter_num = 20 - array_byte_temp
-                For i = 0 To array_byte_temp - 1
+                text_length = TextBox1.Text.Length
+                Enter_num = 20 - text_length
+                For i = 0 To text_length - 1
                     array_byte_send(0) = array_byte_temp_ascii(i)
                     RS232.Write(array_byte_send, 0, 1)
                 Next
@@ -719,9 +719,9 @@ Public Class Form1
                 RS232.Write(array_byte_send, 0, 1)
 
                 array_byte_temp_ascii2 = System.Text.Encoding.ASCII.GetBytes(TextBox2.Text)
-                array_byte_temp = TextBox2.Text.Length
-                Enter_num = 40 - array_byte_temp
-                For i = 0 To array_byte_temp - 1
+                text_length = TextBox2.Text.Length
+                Enter_num = 40 - text_length
+                For i = 0 To text_length - 1
                     array_byte_send(0) = array_byte_temp_ascii2(i)
                     RS232.Write(array_byte_send, 0, 1)
                 Next
@@ -773,7 +773,7 @@ Public Class Form1
 
                 ' Empty text skips the indexing below, which would throw on a zero-length array.
                 If array_byte_temp_ascii.Length = 0 Then
-                    GoTo sss
+                    GoTo count_line1
                 End If
 
                 ' When temp_a sits on a space, step back one. "AB  " ends at index 1, giving "AB".
@@ -789,10 +789,10 @@ Public Class Form1
                     TextBox1.Text = TextBox1.Text + ChrW(array_byte_temp_ascii(i))
                 Next
 
-sss:
-                array_byte_temp = GetStringLength_1_upload(TextBox1.Text)
+count_line1:
+                text_length = GetStringLength_1_upload(TextBox1.Text)
 
-                RichTextBox61.Text = array_byte_temp
+                RichTextBox61.Text = text_length
 
                 TextBox2.Text = ""
 
@@ -819,7 +819,7 @@ sss:
 
 
                 If array_byte_temp_ascii2.Length = 0 Then
-                    GoTo sss2
+                    GoTo count_line2
                 End If
 
                 If array_byte_temp_ascii2(temp_a) = &H20 Then
@@ -832,10 +832,10 @@ sss:
                     TextBox2.Text = TextBox2.Text + ChrW(array_byte_temp_ascii2(i))
                 Next
 
-sss2:
-                array_byte_temp = GetStringLength_2_upload(TextBox2.Text)
+count_line2:
+                text_length = GetStringLength_2_upload(TextBox2.Text)
 
-                RichTextBox62.Text = array_byte_temp
+                RichTextBox62.Text = text_length
 
 
             End If
