@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>Jobs 11 and 12: 001's DFU buttons start the programmers.</summary>
+''' <summary>001's DFU buttons start the programmers.</summary>
 Public Class DfuTests
 
     ''' <summary>Whether a programmer is running, which it then ends.</summary>

@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>Jobs 1, 2 and 13: start, finding the display, and Close.</summary>
+''' <summary>Start, finding the display, and Close.</summary>
 Public Class FindTests
 
     Private Shared ReadOnly Controls As String() = {"btnSend", "ComboBox1", "ComboBox2", "ComboBox3", "Button1", "Button2", "Button3", "Button4", "Button5", "Button6", "Button7", "Button8"}

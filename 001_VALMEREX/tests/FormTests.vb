@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>Jobs 8 to 10: the welcome lines' counts, Stop Now and Scan Next.</summary>
+''' <summary>The welcome lines' counts, Stop Now and Scan Next.</summary>
 Public Class FormTests
 
     <Fact>

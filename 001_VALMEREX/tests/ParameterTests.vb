@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>Jobs 5 to 7: the display's parameters, reset, uploaded and downloaded.</summary>
+''' <summary>The display's parameters, reset, uploaded and downloaded.</summary>
 Public Class ParameterTests
 
     Private Shared ReadOnly Fields As String() = {"text:ComboBox1", "text:ComboBox2", "text:ComboBox3", "text:TextBox1", "text:RichTextBox61", "text:TextBox2", "text:RichTextBox62"}

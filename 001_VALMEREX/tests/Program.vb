@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' The tests' child process, for the jobs that end the process: runs a program's own start (the first
+''' The tests' child process, for the actions that end the process: runs a program's own start (the first
 ''' argument) in this process, its dialogs answered by the steps that follow (see Dialogs).
 ''' </summary>
 Module Program

@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>Jobs 3 and 4: sending text to the display, and clearing it.</summary>
+''' <summary>Sending text to the display, and clearing it.</summary>
 Public Class TextTests
 
     <Fact>

@@ -9,7 +9,7 @@ using System.Threading;
 namespace VALMEREX.Tests
 {
 	/// <summary>
-	/// The tests' child process, for the jobs that end the process: runs a program's own start (the first
+	/// The tests' child process, for the actions that end the process: runs a program's own start (the first
 	/// argument) in this process, its dialogs answered by the steps that follow (see Dialogs).
 	/// </summary>
 	public static class Program

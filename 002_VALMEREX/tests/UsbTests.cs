@@ -3,7 +3,7 @@ using static VALMEREX.Tests.Program;
 
 namespace VALMEREX.Tests
 {
-	/// <summary>Jobs 14 and 15: the USB DFU Programmer, run from its start as a child process.</summary>
+	/// <summary>The USB DFU Programmer, run from its start as a child process.</summary>
 	public class UsbTests
 	{
 		private static readonly string Programmer = typeof(VALMEREX.Form1).Assembly.Location;

@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>Jobs 16 to 18: the UART DFU Programmer, run from its start as a child process.</summary>
+''' <summary>The UART DFU Programmer, run from its start as a child process.</summary>
 Public Class UartTests
 
     Private Shared ReadOnly Programmer As String = GetType(VALMEREX.Form1).Assembly.Location
